@@ -239,7 +239,7 @@ Module moduleGolbal
             ' make sure you specifically invoke this function with "discardbuffer = true" when not using vcom ports.
             Try
                 If (discardbuffer) Then port.DiscardOutBuffer()
-                port.Write(CStr(bytetowrite))
+                port.Write(New Byte() {bytetowrite}, 0, 1)
             Catch ex As Exception
                 RaiseEvent ErrorPortHandling(ex.Message)
             End Try
@@ -738,6 +738,7 @@ Module moduleGolbal
                 If (currentreadposition = 0) Then
                     currentreadposition = CUInt(sfxoffset + Marshal.SizeOf(referencemetadata) + Marshal.SizeOf(metadatachecksum) + versionlength + 1)
                 End If
+                If (currentreadposition >= fssfx.Length - Marshal.SizeOf(sfxoffset)) Then Return -1     ' the trailing offset: no fragment left
                 fssfx.Seek(currentreadposition, SeekOrigin.Begin)
                 binreader = New BinaryReader(fssfx)
                 compressedsize = binreader.ReadUInt16()
