@@ -15,6 +15,7 @@ Public Class frmFirstAssistRun
         frmDevices.Show()
         devices.Update()
         frmDevices.lstConnectedDevices.Items.AddRange(devices.GetConnectedDevices().ToArray())
+        Application.DoEvents()
         frmDevices.Refresh()
         waitfor(2000)
         frmDevices.Close()
@@ -41,6 +42,7 @@ Public Class frmFirstAssistRun
         Dim frmFinish As New frmAfterFnishSetup
         frmFinish.picStatus.BackgroundImage = If(drvstatus = DriverInstallationStatus.DriverInstallSeccess And updated, My.Resources.Success, My.Resources.Failure)
         frmFinish.Show()
+        Application.DoEvents()
         frmFinish.Refresh()
         waitfor(3000)
         frmFinish.Close()
@@ -68,6 +70,7 @@ Public Class frmFirstAssistRun
 
     Private Sub ShowProgress(caption As String)
         lblProgressCaption.Text = caption
+        Application.DoEvents()
         Me.Refresh()
     End Sub
 
