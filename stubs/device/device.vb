@@ -20,7 +20,7 @@ Module device
     Const DeviceKey As String = "SYSTEM\CurrentControlSet\Enum\USB\VID_1209&PID_0001"
     Const Serial As String = "BRIRARA0001"
     Const BslMajor As UShort = 1, BslMinor As UShort = 0
-    Const KnownCommands As UShort = 2
+    Const KnownCommands As UShort = 2                  ' BSL_CMD_UPDATE_FW_WITH_BACKUP (0) and BSL_CMD_FLASH_TEST (1)
 
     Private port As SerialPort
 
