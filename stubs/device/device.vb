@@ -66,8 +66,9 @@ Module device
                     ElseIf valid AndAlso image.Length < fwlength Then
                         image.Write(package, 1, CInt(Math.Min(256, fwlength - image.Length)))
                         If image.Length = fwlength Then
-                            If Crc(image.ToArray()) = fwchecksum Then
-                                File.WriteAllBytes(imagefile, image.ToArray())
+                            Dim received As Byte() = image.ToArray()
+                            If Crc(received) = fwchecksum Then
+                                File.WriteAllBytes(imagefile, received)
                                 Console.WriteLine("device: firmware image of {0} bytes written to {1}", fwlength, imagefile)
                             Else
                                 Console.WriteLine("device: firmware image refused, its CRC-32 does not hold")
