@@ -155,6 +155,7 @@ Module moduleGolbal
                 File.WriteAllText(path & "\Driver.inf", My.Resources.Pelrebex_CDC_Driver)
                 File.WriteAllBytes(path & "\vcom.cat", My.Resources.vcom)
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
         End If
 
@@ -309,6 +310,7 @@ Module moduleGolbal
         Protected Overridable Sub Dispose(disposing As Boolean)
             If Not Me.disposedValue Then
                 If disposing Then
+                    Close()
                 End If
             End If
             Me.disposedValue = True
@@ -386,7 +388,7 @@ Module moduleGolbal
         End Function
 
         Sub BslChangeModeToUpdate()
-            If comport.Enabled = False Then RaiseEvent ErrorAcknowledge(Bsl_Ack.InvalidComPort)
+            If comport.Enabled = False Then RaiseEvent ErrorAcknowledge(Bsl_Ack.InvalidComPort) : Return
             Dim changemode As Byte = Convert.ToByte(127)
             comport.DiscardInputBuffer()
             comport.WriteByte(changemode, True)
@@ -446,13 +448,14 @@ Module moduleGolbal
                 Return False
             End If
 
-            If fwfile.Length = 0 Then Return False
+            If fwfile.Length = 0 OrElse Not File.Exists(fwfile) Then Return False
 
             sfx = New SelfExtractor(fwfile, fwheader)
             If sfx.ReadMetaData() Then
                 fwheader = CType(ByteArrayToStructure(sfx.GetMetaData, GetType(BSL_FWHeader)), BSL_FWHeader)
             Else
                 RaiseEvent ErrorAcknowledge(Bsl_Ack.UnbaleToReadSFXMetaData)
+                sfx.Dispose()
                 Return False
             End If
 
@@ -485,7 +488,7 @@ Module moduleGolbal
                     chunkbuffer = New Byte(chunksize - 1) {}
                     bytesread = sfx.Read(chunkbuffer, 0)
                     If bytesread < 0 Then
-                        completed = True
+                        completed = (bytesread = -1)            ' -1: no fragment left; else the package is broken
                         Exit Do
                     End If
                     timeout = 2000
@@ -517,11 +520,14 @@ Module moduleGolbal
                 If rxbytes.Length = 9 Then
                     fwresponse = CType(ByteArrayToStructure(rxbytes, GetType(BSLPackage_FWResponse)), BSLPackage_FWResponse)
                     RaiseEvent BslPackageFWResponse(CInt(fwresponse.Status), CInt(fwresponse.SequenceNumber), CSng(fwresponse.SequenceNumber / totalsequence * 100))
+                    If fwresponse.Status <> 0 Then Exit Do     ' the device refused the package
                 Else
                     RaiseEvent BslPackageFWResponse(-1, -1, -1)
+                    Exit Do
                 End If
                 sequencenumber = CUInt(sequencenumber + 2)
             Loop
+            sfx.Dispose()
 
             If completed Then
                 Return True
@@ -626,19 +632,20 @@ Module moduleGolbal
         Public Shared Function ComputeChecksum(ByVal sFileName As String) As UInt32
             Dim crc As UInt32
             Try
-                Dim fs As New IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
-                Dim block(4096) As Byte
-                Dim intBlockSize As Integer = 4096
-                Dim intBytesRead As Integer = fs.Read(block, 0, intBlockSize)
-                crc = &HFFFFFFFFUI
-                Do Until intBytesRead <= 0
-                    For i As Integer = 0 To intBytesRead - 1
-                        Dim index As Byte = CByte((crc And &HFF) Xor block(i))
-                        crc = ((crc >> 8) Xor CType(table(index), UInt32))
-                    Next
-                    intBytesRead = fs.Read(block, 0, intBlockSize)
-                Loop
-                Return Not crc
+                Using fs As New IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
+                    Dim block(4096) As Byte
+                    Dim intBlockSize As Integer = 4096
+                    Dim intBytesRead As Integer = fs.Read(block, 0, intBlockSize)
+                    crc = &HFFFFFFFFUI
+                    Do Until intBytesRead <= 0
+                        For i As Integer = 0 To intBytesRead - 1
+                            Dim index As Byte = CByte((crc And &HFF) Xor block(i))
+                            crc = ((crc >> 8) Xor CType(table(index), UInt32))
+                        Next
+                        intBytesRead = fs.Read(block, 0, intBlockSize)
+                    Loop
+                    Return Not crc
+                End Using
             Catch ex As Exception
                 MsgBox(ex.Message)
                 Return 0
@@ -730,11 +737,9 @@ Module moduleGolbal
             Dim compressedbuffer As Byte()                      ' bufffro for data read from binreader
             Dim obfuscatedbuffer As Byte()
             Dim decompressedbuffer As Byte()                    ' buffer for decompressed data
-            Dim fssfx As IO.FileStream
             Dim metadatachecksum As UInt32                      ' checksum stored behind the metadata
 
             Try
-                fssfx = New IO.FileStream(sfxfile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
                 If (currentreadposition = 0) Then
                     currentreadposition = CUInt(sfxoffset + Marshal.SizeOf(referencemetadata) + Marshal.SizeOf(metadatachecksum) + versionlength + 1)
                 End If
@@ -751,8 +756,7 @@ Module moduleGolbal
                 decompressedbuffer.CopyTo(bufftoread, offset)
                 Return decompressedbuffer.Length
             Catch ex As Exception
-                MsgBox(ex.Message)
-                Return -1
+                Return -2                                                   ' the fragment can't be read or decoded
             End Try
 
         End Function
@@ -846,7 +850,7 @@ Module moduleGolbal
                 dec = dencrypter.TransformFinalBlock(obfuscated, 0, obfuscated.Length)
                 Return dec
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
         End Function
 
@@ -916,13 +920,17 @@ Module moduleGolbal
                             Dim khkpvpvialblser As RegistryKey = khkpvpvialbl.OpenSubKey(hwsn)
                             If Not (IsNothing(khkpvpvialblser)) Then
                                 Dim devicekey As RegistryKey = khkpvpvialblser.OpenSubKey("Device Parameters")
-                                If Not (IsNothing(devicekey)) Then devicesfound.Add(devicekey.GetValue("PortName").ToString)
+                                If Not (IsNothing(devicekey)) Then devicesfound.Add(devicekey.GetValue("PortName").ToString) : devicekey.Close()
+                                khkpvpvialblser.Close()
                             End If
 
                         Next
+                        khkpvpvialbl.Close()
                     End If
                 Next
+                khkpvp.Close()
             Next
+            hkeypath.Close()
 
             Return devicesfound
 

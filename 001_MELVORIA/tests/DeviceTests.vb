@@ -46,12 +46,41 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
-    Sub BslRequestCommandFailsOutsideUpdateMode()
+    Sub BslSendFirmwareFailsOnAFragmentThatDoesNotDecode()
+        Dim package As String = Pack(SampleImage(), "1.0")
+        Dim bytes As Byte() = File.ReadAllBytes(package)
+        bytes(bytes.Length - 5) = CByte(bytes(bytes.Length - 5) Xor &HFF)      ' the last fragment's last byte
+        File.WriteAllBytes(package, bytes)
+        Dim port As New ComPortHelper(DevicePort, 115200)
+        Dim bsl As New Bsl(port)
+        Try
+            Assert.True(bsl.BslInitHandshake())
+            bsl.BslChangeModeToUpdate()
+            waitfor(1000)
+            Assert.True(bsl.ResumeComport())
+            Assert.True(bsl.BslRequestCommand(BSL_Command.BSL_CMD_UPDATE_FW_WITH_BACKUP))
+            Assert.False(bsl.BslSendFirmware(package))
+        Finally
+            port.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub DisposingTheBslClosesItsPort()
+        Dim bsl As New Bsl(New ComPortHelper(DevicePort, 115200))
+        Assert.True(bsl.BslInitHandshake())
+        bsl.Dispose()
+        Assert.False(bsl.BslInitHandshake())
+    End Sub
+
+    <Fact>
+    Sub BslRequestCommandAndBslSendFirmwareFailOutsideUpdateMode()
         Dim port As New ComPortHelper(DevicePort, 115200)
         Dim bsl As New Bsl(port)
         Try
             Assert.True(bsl.BslInitHandshake())
             Assert.False(bsl.BslRequestCommand(BSL_Command.BSL_CMD_UPDATE_FW_WITH_BACKUP))
+            Assert.False(bsl.BslSendFirmware(Pack(SampleImage(), "1.0")))          ' the device refuses its packages
         Finally
             port.Close()
         End Try
@@ -69,6 +98,16 @@ Public Class DeviceTests
             port.Close()
         End Try
         Assert.Equal(Bsl_Ack.UnbaleToReadSFXMetaData, Assert.Single(errors))
+    End Sub
+
+    <Fact>
+    Sub BslSendFirmwareFailsForAPackageThatIsNotThere()
+        Dim port As New ComPortHelper(DevicePort, 115200)
+        Try
+            Assert.False(New Bsl(port).BslSendFirmware(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())))
+        Finally
+            port.Close()
+        End Try
     End Sub
 
     <Fact>

@@ -3,10 +3,10 @@
 ' It registers itself as Windows' PnP does (HKLM\SYSTEM\CurrentControlSet\Enum\USB\VID_1209&PID_0001\
 ' <serial>\Device Parameters, PortName = the host's port name) and serves the boot loader protocol,
 ' little endian, until its port closes; then it removes that entry.
-'   0x00                                   -> 0x01, BSL major, minor (UInt16 each)
+'   0x00                                   -> 0x01, BSL major, minor (UInt16 each); a new session, not in update mode
 '   0x7F                                   -> update mode, no answer
 '   0x02, command (UInt16)                 -> 0x03, status (UInt32): 0 in update mode for a known command
-'   0x04, 256 bytes, sequence, CRC-32      -> 0x05, status (UInt32): 0 when the CRC holds, sequence (UInt32)
+'   0x04, 256 bytes, sequence, CRC-32      -> 0x05, status (UInt32): 0 in update mode when the CRC holds, sequence (UInt32)
 ' Package 0 carries the firmware header (identifier, version, length, CRC-32 of the image) and its
 ' CRC-32; the packages after it carry the image. Once the whole image has come and its CRC-32 holds,
 ' it is written to the image file, and the device leaves update mode.
@@ -46,6 +46,7 @@ Module device
         Do
             Select Case ReadExactly(1)(0)
                 Case &H0
+                    updatemode = False
                     Reply(New Byte() {&H1}, BitConverter.GetBytes(BslMajor), BitConverter.GetBytes(BslMinor))
                 Case &H7F
                     updatemode = True
@@ -58,7 +59,7 @@ Module device
                     package(0) = &H4
                     ReadExactly(264).CopyTo(package, 1)
                     Dim sequence As UInteger = BitConverter.ToUInt32(package, 257)
-                    Dim valid As Boolean = Crc(package.Take(261)) = BitConverter.ToUInt32(package, 261)
+                    Dim valid As Boolean = updatemode AndAlso Crc(package.Take(261)) = BitConverter.ToUInt32(package, 261)
                     If valid AndAlso sequence = 0 Then
                         fwlength = BitConverter.ToUInt32(package, 9)
                         fwchecksum = BitConverter.ToUInt32(package, 13)
