@@ -31,11 +31,7 @@ Public Class DeviceTests
         Dim bsl As New Bsl(port)
         AddHandler bsl.BslPackageFWResponse, Sub(status, sequence, percent) progress.Add(percent)
         Try
-            Assert.True(bsl.BslInitHandshake())
-            bsl.BslChangeModeToUpdate()
-            waitfor(1000)
-            Assert.True(bsl.ResumeComport())
-            Assert.True(bsl.BslRequestCommand(BSL_Command.BSL_CMD_UPDATE_FW_WITH_BACKUP))
+            EnterUpdateMode(bsl)
             Assert.True(bsl.BslSendFirmware(Pack(image, "1.0")))
         Finally
             port.Close()
@@ -54,11 +50,7 @@ Public Class DeviceTests
         Dim port As New ComPortHelper(DevicePort, 115200)
         Dim bsl As New Bsl(port)
         Try
-            Assert.True(bsl.BslInitHandshake())
-            bsl.BslChangeModeToUpdate()
-            waitfor(1000)
-            Assert.True(bsl.ResumeComport())
-            Assert.True(bsl.BslRequestCommand(BSL_Command.BSL_CMD_UPDATE_FW_WITH_BACKUP))
+            EnterUpdateMode(bsl)
             Assert.False(bsl.BslSendFirmware(package))
         Finally
             port.Close()
@@ -117,6 +109,15 @@ Public Class DeviceTests
         AddHandler bsl.ErrorAcknowledge, Sub(e) errors.Add(e)
         Assert.False(bsl.BslInitHandshake())
         Assert.Equal(Bsl_Ack.InvalidComPort, Assert.Single(errors))
+    End Sub
+
+    ''' <summary>Takes the device into update mode as the setup program does.</summary>
+    Private Sub EnterUpdateMode(bsl As Bsl)
+        Assert.True(bsl.BslInitHandshake())
+        bsl.BslChangeModeToUpdate()
+        waitfor(1000)
+        Assert.True(bsl.ResumeComport())
+        Assert.True(bsl.BslRequestCommand(BSL_Command.BSL_CMD_UPDATE_FW_WITH_BACKUP))
     End Sub
 
     <Fact>
