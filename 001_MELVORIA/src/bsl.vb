@@ -911,24 +911,24 @@ Module moduleGolbal
             hkeypath = hklm.OpenSubKey("SYSTEM\\CurrentControlSet\\Enum")
             On Error Resume Next
             For Each keyi As String In hkeypath.GetSubKeyNames
-                Dim khkpvp As RegistryKey = hkeypath.OpenSubKey(keyi)
-                For Each subkeyi As String In khkpvp.GetSubKeyNames
+                Dim enumeratorkey As RegistryKey = hkeypath.OpenSubKey(keyi)
+                For Each subkeyi As String In enumeratorkey.GetSubKeyNames
                     Dim m As Match = regpid.Match(subkeyi)
                     If (m.Success) Then
-                        Dim khkpvpvialbl As RegistryKey = khkpvp.OpenSubKey(subkeyi)
-                        For Each hwsn As String In khkpvpvialbl.GetSubKeyNames
-                            Dim khkpvpvialblser As RegistryKey = khkpvpvialbl.OpenSubKey(hwsn)
-                            If Not (IsNothing(khkpvpvialblser)) Then
-                                Dim devicekey As RegistryKey = khkpvpvialblser.OpenSubKey("Device Parameters")
+                        Dim vidpidkey As RegistryKey = enumeratorkey.OpenSubKey(subkeyi)
+                        For Each hwsn As String In vidpidkey.GetSubKeyNames
+                            Dim instancekey As RegistryKey = vidpidkey.OpenSubKey(hwsn)
+                            If Not (IsNothing(instancekey)) Then
+                                Dim devicekey As RegistryKey = instancekey.OpenSubKey("Device Parameters")
                                 If Not (IsNothing(devicekey)) Then devicesfound.Add(devicekey.GetValue("PortName").ToString) : devicekey.Close()
-                                khkpvpvialblser.Close()
+                                instancekey.Close()
                             End If
 
                         Next
-                        khkpvpvialbl.Close()
+                        vidpidkey.Close()
                     End If
                 Next
-                khkpvp.Close()
+                enumeratorkey.Close()
             Next
             hkeypath.Close()
 
