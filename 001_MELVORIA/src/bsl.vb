@@ -772,35 +772,35 @@ Module moduleGolbal
         End Property
 
         Public Shared Function Compress(raw As Byte()) As Byte()
-            Using memoteco As New System.IO.MemoryStream()
-                Using deco As New System.IO.Compression.DeflateStream(memoteco, _
+            Using compressedstream As New System.IO.MemoryStream()
+                Using deflatestream As New System.IO.Compression.DeflateStream(compressedstream, _
                 System.IO.Compression.CompressionMode.Compress, True)
-                    deco.Write(raw, 0, raw.Length)
-                    deco.Flush()
-                    deco.Close()
+                    deflatestream.Write(raw, 0, raw.Length)
+                    deflatestream.Flush()
+                    deflatestream.Close()
                 End Using
-                Return memoteco.ToArray()
+                Return compressedstream.ToArray()
             End Using
         End Function
 
         Public Shared Function Decompress(raw As Byte()) As Byte()
-            Dim memoteco As New System.IO.MemoryStream()
-            memoteco.Write(raw, 0, raw.Length)
-            memoteco.Position = 0
+            Dim compressedstream As New System.IO.MemoryStream()
+            compressedstream.Write(raw, 0, raw.Length)
+            compressedstream.Position = 0
 
-            Dim gzs As New System.IO.Compression.DeflateStream(memoteco, System.IO.Compression.CompressionMode.Decompress, True)
+            Dim deflatestream As New System.IO.Compression.DeflateStream(compressedstream, System.IO.Compression.CompressionMode.Decompress, True)
 
             Dim memRaw As New System.IO.MemoryStream()
             Dim buf As Byte() = New Byte(63) {}
             Dim read As Int32 = -1
 
-            read = gzs.Read(buf, 0, buf.Length)
+            read = deflatestream.Read(buf, 0, buf.Length)
             Do While read > 0
                 memRaw.Write(buf, 0, read)
-                read = gzs.Read(buf, 0, buf.Length)
+                read = deflatestream.Read(buf, 0, buf.Length)
             Loop
 
-            gzs.Close()
+            deflatestream.Close()
 
             Return memRaw.ToArray()
         End Function
