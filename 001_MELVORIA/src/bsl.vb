@@ -372,14 +372,14 @@ Module moduleGolbal
                 Return False
             End If
 
-            handshakereq.Type = CByte(0)
+            handshakereq.Type = 0
             bytearray = StructureToByteArray(handshakereq)
             comport.DiscardInputBuffer()
             comport.WriteBytes(bytearray, True)
-            rxbytearray = comport.ReadBytes(CUInt(5), &H7D0)
+            rxbytearray = comport.ReadBytes(5, 2000)
             If IsNothing(rxbytearray) Then Return False
             If (rxbytearray.Length = 5) Then handshakerx = CType(ByteArrayToStructure(rxbytearray, GetType(BSLPackage_HandshakeResponse)), BSLPackage_HandshakeResponse)
-            If (handshakerx.Type = CByte(1)) Then
+            If (handshakerx.Type = 1) Then
                 RaiseEvent BslHandshakeResponse(handshakerx.BSLMajorVersion, handshakerx.BSLMinorVersion)
                 Return True
             Else
@@ -389,9 +389,8 @@ Module moduleGolbal
 
         Sub BslChangeModeToUpdate()
             If comport.Enabled = False Then RaiseEvent ErrorAcknowledge(Bsl_Ack.InvalidComPort) : Return
-            Dim changemode As Byte = Convert.ToByte(127)
             comport.DiscardInputBuffer()
-            comport.WriteByte(changemode, True)
+            comport.WriteByte(BSL_ChangeMode_Sequence.BSL_ENTER_INTO_UPDATE, True)
             comport.Close()
             comclosed = True
         End Sub
@@ -407,15 +406,15 @@ Module moduleGolbal
                 Return False
             End If
 
-            requestcommand.Type = CByte(2)
+            requestcommand.Type = 2
             requestcommand.Command = CUShort(command)
             bytearray = StructureToByteArray(requestcommand)
             comport.DiscardInputBuffer()
             comport.WriteBytes(bytearray, True)
-            rsparray = comport.ReadBytes(CUInt(5), &H7D0)
+            rsparray = comport.ReadBytes(5, 2000)
             If IsNothing(rsparray) Then Return False
             If (rsparray.Length = 5) Then responsecommand = CType(ByteArrayToStructure(rsparray, GetType(BSLPackage_CommandResponse)), BSLPackage_CommandResponse)
-            If (responsecommand.Type = CByte(3) And responsecommand.Status = CUInt(0)) Then
+            If (responsecommand.Type = 3 And responsecommand.Status = 0) Then
                 RaiseEvent BslCommandResponse(responsecommand.Status)
                 Return True
             Else
@@ -640,7 +639,7 @@ Module moduleGolbal
                     Do Until intBytesRead <= 0
                         For i As Integer = 0 To intBytesRead - 1
                             Dim index As Byte = CByte((crc And &HFF) Xor block(i))
-                            crc = ((crc >> 8) Xor CType(table(index), UInt32))
+                            crc = ((crc >> 8) Xor table(index))
                         Next
                         intBytesRead = fs.Read(block, 0, intBlockSize)
                     Loop
@@ -694,7 +693,7 @@ Module moduleGolbal
 
             Try
                 ' read the offset
-                fssfx.Seek(0 - Marshal.SizeOf(offsetvalue), SeekOrigin.End)
+                fssfx.Seek(-Marshal.SizeOf(offsetvalue), SeekOrigin.End)
                 Dim MetaDataCheckSum As UInt32                      ' checksum of the MetaData
                 Dim firmwareheasder As Byte()
                 Dim metadatabin As BinaryReader
@@ -709,8 +708,7 @@ Module moduleGolbal
                 metadatabin.Read(sfxmetadata, 0, sfxmetadata.Length)                        ' read metadata into the buffer
                 MetaDataCheckSum = metadatabin.ReadUInt32()                                 ' read the checksum of the metadata
                 Dim versionbytes As Byte()                                                  ' buffer for version string
-                Dim versionlength_b As Byte = metadatabin.ReadByte()                        ' version string length 1byte
-                versionlength = Convert.ToUInt16(versionlength_b)
+                versionlength = metadatabin.ReadByte()                                      ' version string length 1byte
                 versionbytes = New Byte(versionlength - 1) {}
                 metadatabin.Read(versionbytes, 0, versionbytes.Length)                      ' read the version string
                 version = System.Text.Encoding.ASCII.GetString(versionbytes)                ' update the class property (string)
