@@ -906,7 +906,7 @@ Module moduleGolbal
             Dim hklm, hkeypath As RegistryKey
             ' registry path: HKLM\SYSTEM\CurrentControlSet\Enum
             hklm = RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, RegistryView.Registry32)
-            hkeypath = hklm.OpenSubKey("SYSTEM\\CurrentControlSet\\Enum")
+            hkeypath = hklm.OpenSubKey("SYSTEM\CurrentControlSet\Enum")
             On Error Resume Next
             For Each keyi As String In hkeypath.GetSubKeyNames
                 Dim enumeratorkey As RegistryKey = hkeypath.OpenSubKey(keyi)
